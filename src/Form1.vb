@@ -49,7 +49,7 @@ Public Class Form1
                 If Convert.ToString(respuestacap.TrackId) = "ES BOLETA" Then
                     ' The folio is appended with no separator, e.g. folio 123 gives "Boleta
                     ' Electrónica123.pdf" under the row's sector folder.
-                    Shell("explorer.exe root=\\192.168.7.13\ERP\SOFTLAND\DATOS\" & sector & "\PDF\Boleta Electrónica" & String.Format(respuestacap.FolioDte) & ".pdf")
+                    Shell("explorer.exe root=\\" & My.Settings.ServidorPdf & "\ERP\SOFTLAND\DATOS\" & sector & "\PDF\Boleta Electrónica" & String.Format(respuestacap.FolioDte) & ".pdf")
                     ' Shell does not wait for the viewer, so the record is marked issued right
                     ' after the launch.
                     oSqlEmitida = "UPDATE fnza_temp_boleta_electronica SET emitida=1 WHERE boleta_64 = @boleta_64"
@@ -58,7 +58,7 @@ Public Class Form1
                     oSqlEmitidaCom.ExecuteNonQuery()
                     Me.Close()
                 Else
-                    Shell("explorer.exe root=\\192.168.7.13\ERP\SOFTLAND\DATOS\" & sector & "\PDF\Nota de Credito Electrónica" & String.Format(respuestacap.FolioDte) & ".pdf")
+                    Shell("explorer.exe root=\\" & My.Settings.ServidorPdf & "\ERP\SOFTLAND\DATOS\" & sector & "\PDF\Nota de Credito Electrónica" & String.Format(respuestacap.FolioDte) & ".pdf")
                     oSqlEmitida = "UPDATE fnza_temp_boleta_electronica SET emitida=1 WHERE boleta_64 = @boleta_64"
                     oSqlEmitidaCom = New MySqlCommand(oSqlEmitida, oConection)
                     oSqlEmitidaCom.Parameters.AddWithValue("@boleta_64", Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("Boleta_64")))
@@ -102,7 +102,7 @@ Public Class Form1
 
         Try
 
-            Me.oConection.ConnectionString = "Data Source=192.168.7.91;Database=" & Me.oBaseDatos & ";User Id=YOUR_DB_USER;Password=YOUR_DB_PASSWORD"
+            Me.oConection.ConnectionString = "Data Source=" & My.Settings.ServidorBd & ";Database=" & Me.oBaseDatos & ";User Id=YOUR_DB_USER;Password=YOUR_DB_PASSWORD"
             oSqlConsulta = "Select mid(boleta,1,1) as DocumentoTipo from fnza_temp_boleta_electronica"
 
             Me.oDataAdapter = New MySqlDataAdapter(oSqlConsulta, oConection)
