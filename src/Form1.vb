@@ -28,18 +28,20 @@ Public Class Form1
             ' row. Fill adds the extra columns to the existing table.
             oDataSet.Clear()
             oDataAdapter.Fill(oDataSet, "fnza_temp_boleta_electronica")
-            sector = Convert.ToString(oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("sector"))
 
             If Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows.Count() = 0 Then
                 MessageBox.Show("Problemas con la Base de datos", "Blta")
                 oSqlEmitida = "UPDATE fnza_temp_boleta_electronica SET emitida=0 WHERE boleta_64 = @boleta_64"
                 oSqlEmitidaCom = New MySqlCommand(oSqlEmitida, oConection)
-                oSqlEmitidaCom.Parameters.AddWithValue("@boleta_64", Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("Boleta_64")))
+                oSqlEmitidaCom.Parameters.AddWithValue("@boleta_64", DBNull.Value)
                 oSqlEmitidaCom.ExecuteNonQuery()
                 Me.Close()
+                Exit Sub
             End If
+            sector = Convert.ToString(oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("sector"))
 
             respuestacap = capidte.CapturarDte(Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("Boleta_64")), documentocapturarrespuesta, Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("PathBd")), nombre_rut_repres, nombre_empresa)
+            capidte.Close()
    
             If respuestacap.TerminadoOk = True Then
 
@@ -79,6 +81,8 @@ Public Class Form1
 
 
         Catch ex As Exception
+            capidte.Abort()
+            MessageBox.Show(ex.Message)
         End Try
 
 

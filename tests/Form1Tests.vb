@@ -7,6 +7,11 @@ Imports MySql.Data.MySqlClient
 ' and stubs/explorer.exe on PATH, all of which "run.sh test" sets up.
 Public Class Form1Tests
 
+    ' As the program's start does (My.MyApplication.OnCreateMainForm).
+    Shared Sub New()
+        WindowsFormsSynchronizationContext.AutoInstall = False
+    End Sub
+
     Private Shared ReadOnly Cadena As String = "Data Source=localhost;Database=" & File.ReadAllText("C:\Windows\gescol.ini").Substring(26, 9) & ";User Id=YOUR_DB_USER;Password=YOUR_DB_PASSWORD"
 
     Private Shared Function Ejecutar(consulta As String, ParamArray valores() As Object) As Object
@@ -107,6 +112,26 @@ Public Class Form1Tests
         Assert.Equal(0, Convert.ToInt32(Emitida()))
         Assert.True(f.IsDisposed)
         Assert.False(File.Exists("explorer.log"))
+    End Sub
+
+    <Fact>
+    Public Sub Aceptar_SinDocumentoPendienteAvisaYCierra()
+        Pendiente("B1001", "39;1001")
+        Dim f = Abrir()
+        Ejecutar("DELETE FROM fnza_temp_boleta_electronica")
+        Assert.Equal("Problemas con la Base de datos", CerrandoDialogo(Sub() CType(f.Controls("Button1"), Button).PerformClick()))
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub Aceptar_FallaDeLaBaseMuestraElErrorYNoCierra()
+        Pendiente("B1001", "39;1001")
+        Dim f = Abrir()
+        f.oConection.Close()
+        Assert.NotNull(CerrandoDialogo(Sub() CType(f.Controls("Button1"), Button).PerformClick()))
+        Assert.False(f.IsDisposed)
+        Assert.Equal(DBNull.Value, Emitida())
+        f.Close()
     End Sub
 
     <Fact>
