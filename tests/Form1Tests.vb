@@ -64,6 +64,11 @@ Public Class Form1Tests
         Return f
     End Function
 
+    ' Clicks Aceptar and returns the message that it shows, or Nothing.
+    Private Shared Function Aceptar(f As Form1) As String
+        Return CerrandoDialogo(Sub() CType(f.Controls("Button1"), Button).PerformClick())
+    End Function
+
     ' Waits for stubs/explorer.exe, which Shell starts without waiting, to record its arguments.
     Private Shared Function Explorador() As String
         For intento = 1 To 100
@@ -97,7 +102,7 @@ Public Class Form1Tests
     Public Sub Aceptar_AbreElPdfYMarcaEmitida(boleta As String, linea As String, pdf As String)
         Pendiente(boleta, linea)
         Dim f = Abrir()
-        Assert.Null(CerrandoDialogo(Sub() CType(f.Controls("Button1"), Button).PerformClick()))
+        Assert.Null(Aceptar(f))
         Assert.EndsWith(pdf, Explorador())
         Assert.Equal(1, Convert.ToInt32(Emitida()))
         Assert.True(f.IsDisposed)
@@ -107,8 +112,7 @@ Public Class Form1Tests
     Public Sub Aceptar_DocumentoRechazadoMuestraElErrorYMarcaNoEmitida()
         Pendiente("F0033", "33;33;76543210-K")
         Dim f = Abrir()
-        Assert.Equal("Código Error: [5],  Descripción: [Tipo de documento no soportado: 33]",
-                     CerrandoDialogo(Sub() CType(f.Controls("Button1"), Button).PerformClick()))
+        Assert.Equal("Código Error: [5],  Descripción: [Tipo de documento no soportado: 33]", Aceptar(f))
         Assert.Equal(0, Convert.ToInt32(Emitida()))
         Assert.True(f.IsDisposed)
         Assert.False(File.Exists("explorer.log"))
@@ -119,7 +123,7 @@ Public Class Form1Tests
         Pendiente("B1001", "39;1001")
         Dim f = Abrir()
         Ejecutar("DELETE FROM fnza_temp_boleta_electronica")
-        Assert.Equal("Problemas con la Base de datos", CerrandoDialogo(Sub() CType(f.Controls("Button1"), Button).PerformClick()))
+        Assert.Equal("Problemas con la Base de datos", Aceptar(f))
         Assert.True(f.IsDisposed)
     End Sub
 
@@ -128,7 +132,7 @@ Public Class Form1Tests
         Pendiente("B1001", "39;1001")
         Dim f = Abrir()
         f.oConection.Close()
-        Assert.NotNull(CerrandoDialogo(Sub() CType(f.Controls("Button1"), Button).PerformClick()))
+        Assert.NotNull(Aceptar(f))
         Assert.False(f.IsDisposed)
         Assert.Equal(DBNull.Value, Emitida())
         f.Close()
