@@ -15,7 +15,7 @@ Public Class Form1
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim nombre_rut_repres As String = "dte"
-        Dim documentocapturarrespuesta As String = "TXT"
+        Dim extension_archivo As String = "TXT"
         Dim nombre_empresa As String = "EMPRESA EJEMPLO LTDA"
         Dim capidte As New ServiceReference1.CapturaDteExternoClient
         Dim respuestacap As New ServiceReference1.RespuestaCaptura
@@ -40,7 +40,7 @@ Public Class Form1
             End If
             sector = Convert.ToString(oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("sector"))
 
-            respuestacap = capidte.CapturarDte(Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("Boleta_64")), documentocapturarrespuesta, Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("PathBd")), nombre_rut_repres, nombre_empresa)
+            respuestacap = capidte.CapturarDte(Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("Boleta_64")), extension_archivo, Convert.ToString(Me.oDataSet.Tables("fnza_temp_boleta_electronica").Rows(0).Item("PathBd")), nombre_rut_repres, nombre_empresa)
             capidte.Close()
    
             If respuestacap.TerminadoOk = True Then
