@@ -18,7 +18,7 @@ Public Class Form1
         Dim extension_archivo As String = "TXT"
         Dim nombre_empresa As String = "EMPRESA EJEMPLO LTDA"
         Dim capidte As New ServiceReference1.CapturaDteExternoClient
-        Dim respuestacap As New ServiceReference1.RespuestaCaptura
+        Dim respuestacap As ServiceReference1.RespuestaCaptura
 
         Try
             ' Every row is read, but only Rows(0) is used below.
@@ -48,7 +48,7 @@ Public Class Form1
 
                 ' The PDF name follows the service's TrackId, not the DocumentoTipo read at load.
                 ' Any successful result other than "ES BOLETA" opens the credit note name.
-                If Convert.ToString(respuestacap.TrackId) = "ES BOLETA" Then
+                If respuestacap.TrackId = "ES BOLETA" Then
                     ' The folio is appended with no separator, e.g. folio 123 gives "Boleta
                     ' Electrónica123.pdf" under the row's sector folder.
                     Shell("explorer.exe root=\\" & My.Settings.ServidorPdf & "\ERP\SOFTLAND\DATOS\" & sector & "\PDF\Boleta Electrónica" & String.Format(respuestacap.FolioDte) & ".pdf")
